@@ -127,6 +127,9 @@ Public Class Main
                 ' Fill opens and closes the connection itself, so con is never opened in this
                 ' branch.
                 DA.Fill(MyDataset, "shedegi")
+                ' Unbound first: Mono's grid fails to swap to a result with fewer columns while it
+                ' sizes the old ones to the displayed cells.
+                GridView.DataSource = Nothing
                 GridView.DataSource = MyDataset
                 GridView.DataMember = "shedegi"
             Catch ex As Exception

@@ -135,10 +135,12 @@ Public Class sql_connect
         Dim i As Integer
         Main.ToolStripStatusLabel1.Text = "SQL Server"
         Me.Close()
+        Main.ToolStripBase.Items.Clear()
         For i = 0 To ComboBase.Items.Count - 1
             Main.ToolStripBase.Items.Add(ComboBase.Items.Item(i))
         Next
-        ' Both lists hold the same items in the same order, so the index carries over.
+        ' Main's list is emptied first, so both lists hold the same items in the same order and the index
+        ' carries over.
         Main.ToolStripBase.SelectedIndex = ComboBase.SelectedIndex
         Main.ToolStripButExecute.Enabled = True
         Main.TextQuery.Enabled = True
