@@ -138,4 +138,41 @@ Public Class ConnectTests
         StringAssert.EndsWith(vbCr & "2 rows affected", dialogs.Messages(0))
         StringAssert.Contains("no such table: Nowhere", dialogs.Messages(1))
     End Sub
+
+    ''' <summary>Puts the File menu item's statement alone in the query box and executes it on the database.</summary>
+    Private Sub RunMenuItem(item As ToolStripMenuItem, database As String)
+        form.ToolStripBase.SelectedItem = database
+        form.TextQuery.Text = ""
+        item.PerformClick()
+        form.ToolStripButExecute.PerformClick()
+    End Sub
+
+    <Test>
+    Public Sub FileMenuStatementsCreateBackUpDropRestoreAndShrinkPosDb()
+        Try
+            Sql("master", "DROP DATABASE pos_db")
+        Catch ex As SqlException
+        End Try
+        Connect(form, dialogs, "master")
+        RunMenuItem(form.NewBaseToolStripMenuItem, "master")
+        Connect(form, dialogs, "pos_db")
+        form.TextQuery.Text = "create table items (name nvarchar(20)); insert into items values ('pen')"
+        form.ToolStripButExecute.PerformClick()
+        RunMenuItem(form.BackUpToolStripMenuItem, "pos_db")
+        RunMenuItem(form.DeleteBaseToolStripMenuItem, "master")
+        RunMenuItem(form.RestoreToolStripMenuItem, "master")
+        form.ToolStripBase.SelectedItem = "pos_db"
+        form.TextQuery.Text = "select * from items"
+        form.ToolStripButExecute.PerformClick()
+        Assert.AreEqual("pen", form.GridView.Rows(0).Cells(0).Value)
+        RunMenuItem(form.ShrinkToolStripMenuItem, "pos_db")
+        Assert.AreEqual({"DbId", "FileId", "CurrentSize", "MinimumSize", "UsedPages", "EstimatedPages"}, form.GridView.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText).ToArray())
+        Assert.AreEqual("1 rows", form.ToolStripStatusLabel2.Text)
+        RunMenuItem(form.DeleteBaseToolStripMenuItem, "master")
+        RunMenuItem(form.DeleteBaseToolStripMenuItem, "master")
+        Dim shown = dialogs.Messages.Where(Function(m) m <> "Test connection succeeded.").ToList()
+        Assert.AreEqual(7, shown.Count, String.Join(vbLf, shown))
+        Assert.IsTrue(shown.Take(6).All(Function(m) m.Contains("rows affected")), String.Join(vbLf, shown))
+        StringAssert.StartsWith("Cannot drop the database 'pos_db', because it does not exist", shown(6))
+    End Sub
 End Class
