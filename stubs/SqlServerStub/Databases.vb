@@ -21,9 +21,9 @@ Public Class Databases
         Me.dataFolder = Path.GetFullPath(dataFolder)
         Me.backupFolder = Path.GetFullPath(backupFolder)
         Directory.CreateDirectory(Me.dataFolder)
-        If File.Exists(FileOf("master")) Then Return
         Using master = Open("master", SqliteOpenMode.ReadWriteCreate)
-            Run(master, "create table sysdatabases (name nvarchar(128) collate nocase not null primary key, dbid smallint not null, crdate datetime not null)")
+            Run(master, "create table if not exists sysdatabases (name nvarchar(128) collate nocase not null primary key, dbid smallint not null, crdate datetime not null)")
+            If Run(master, "select count(*) from sysdatabases") > 0 Then Return
         End Using
         For Each name In {"master", "tempdb", "model", "msdb"}
             Add(name)

@@ -44,6 +44,8 @@ Public Class TdsSession
                 End Select
             Loop
         Catch ex As IOException
+        Catch ex As Exception
+            Console.Error.WriteLine(ex)
         Finally
             client.Close()
         End Try
