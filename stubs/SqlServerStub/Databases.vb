@@ -44,6 +44,9 @@ Public Class Databases
         If results IsNot Nothing Then Return results
         results = New List(Of ResultSet)
         Using con = Open(database), command = con.CreateCommand()
+            con.CreateFunction("db_name", Function() database)
+            Run(con, TablesView)
+            Run(con, ColumnsView)
             command.CommandText = Translate(con, database, sql)
             command.Parameters.AddRange(parameters)
             ' SQLite's count of the last change stays after a statement that changes no rows, so the
@@ -111,9 +114,10 @@ Public Class Databases
         Dim database As String = Listed(m.Groups(1).Value)
         Using con = Open(database), master = Open("master")
             Run(con, "vacuum")
-            Dim used As Long = Math.Ceiling((Run(con, "pragma page_count") - Run(con, "pragma freelist_count")) * Run(con, "pragma page_size") / 8192)
+            Dim pageSize As Long = Run(con, "pragma page_size")
+            Dim used As Long = Math.Ceiling((Run(con, "pragma page_count") - Run(con, "pragma freelist_count")) * pageSize / 8192)
             shrunk.Rows.Add({Run(master, "select dbid from sysdatabases where name = @p0", database), 1L,
-                CLng(Math.Ceiling(New FileInfo(FileOf(database)).Length / 8192)), CLng(Math.Ceiling(Run(con, "pragma page_size") / 8192)), used, used})
+                CLng(Math.Ceiling(New FileInfo(FileOf(database)).Length / 8192)), CLng(Math.Ceiling(pageSize / 8192)), used, used})
         End Using
         Return New List(Of ResultSet) From {shrunk}
     End Function
@@ -170,9 +174,6 @@ Public Class Databases
     Private Function Open(database As String, Optional mode As SqliteOpenMode = SqliteOpenMode.ReadWrite) As SqliteConnection
         Dim con As New SqliteConnection(New SqliteConnectionStringBuilder With {.DataSource = FileOf(database), .Mode = mode, .Pooling = False}.ToString())
         con.Open()
-        con.CreateFunction("db_name", Function() database)
-        Run(con, TablesView)
-        Run(con, ColumnsView)
         Return con
     End Function
 
