@@ -96,9 +96,9 @@ Public Class Main
         Dim flag As Boolean
         ' Rebuilt on every run, so a database picked in ToolStripBase takes effect on the next
         ' execution.
-        Dim constr As String = "Data Source=" & BaseUser.server & ";Initial Catalog=" & _
-        Me.ToolStripBase.Text & ";User ID=" & BaseUser.userid & _
-        ";PWD=" & BaseUser.password
+        Dim constr As String = New SqlConnectionStringBuilder With {.DataSource = BaseUser.server, .InitialCatalog = _
+        Me.ToolStripBase.Text, .UserID = BaseUser.userid, _
+        .Password = BaseUser.password}.ConnectionString
 
         Dim con As New SqlConnection(constr)
         Dim command As New SqlCommand

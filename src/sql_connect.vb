@@ -15,7 +15,7 @@ Public Class sql_connect
 
         Try
             'Connection au serveur
-            Dim bddconnect As New System.Data.SqlClient.SqlConnection("server=" + Me.TextServer.Text + ";database=;user id=" + Me.TextID.Text + ";password=" + Me.TextPass.Text + ";")
+            Dim bddconnect As New System.Data.SqlClient.SqlConnection(New System.Data.SqlClient.SqlConnectionStringBuilder With {.DataSource = Me.TextServer.Text, .UserID = Me.TextID.Text, .Password = Me.TextPass.Text}.ConnectionString)
             bddconnect.Open()
 
             'Récupérer la liste des DB
@@ -57,13 +57,19 @@ Public Class sql_connect
                     Main.Tree_View.Nodes.Item(0).Nodes.Item(0).Nodes.Item(j).Nodes.Item(0).SelectedImageIndex = 1
 
                     ' Connect database
-                    Dim bddconnect2 As New System.Data.SqlClient.SqlConnection("server=" + Main.BaseUser.server + ";database=" + db("DATABASE_NAME").ToString + ";user id=" + Main.BaseUser.userid + ";password=" + Main.BaseUser.password + ";")
-                    bddconnect2.Open()
-                    Dim rstable, rscolumn As System.Data.DataTable
+                    Dim bddconnect2 As New System.Data.SqlClient.SqlConnection(New System.Data.SqlClient.SqlConnectionStringBuilder With {.DataSource = Main.BaseUser.server, .InitialCatalog = db("DATABASE_NAME").ToString, .UserID = Main.BaseUser.userid, .Password = Main.BaseUser.password}.ConnectionString)
+                    Dim rstable, rscolumn As New System.Data.DataTable
+                    ' A database that the login can't open or read keeps its node with only what was
+                    ' read (no tables where it can't be opened), and the listing goes on with the next one.
+                    Try
+                        bddconnect2.Open()
 
-                    rstable = bddconnect2.GetSchema(System.Data.SqlClient.SqlClientMetaDataCollectionNames.Tables)
-                    rscolumn = bddconnect2.GetSchema(System.Data.SqlClient.SqlClientMetaDataCollectionNames.Columns)
-                    bddconnect2.Close()
+                        rstable = bddconnect2.GetSchema(System.Data.SqlClient.SqlClientMetaDataCollectionNames.Tables)
+                        rscolumn = bddconnect2.GetSchema(System.Data.SqlClient.SqlClientMetaDataCollectionNames.Columns)
+                        bddconnect2.Close()
+                    Catch ex As Exception
+                        bddconnect2.Close()
+                    End Try
 
                     k = 0
                     For Each table As System.Data.DataRow In rstable.Rows
@@ -82,7 +88,7 @@ Public Class sql_connect
                             Main.Tree_View.Nodes.Item(0).Nodes.Item(0).Nodes.Item(j).Nodes.Item(0).Nodes.Item(k).Nodes.Item(0).SelectedImageIndex = 1
                             Dim i As Integer = 0
                             For Each key As System.Data.DataRow In rscolumn.Rows
-                                If table.Item("TABLE_NAME") = key.Item("TABLE_NAME") Then
+                                If table.Item("TABLE_NAME") = key.Item("TABLE_NAME") AndAlso table.Item("TABLE_SCHEMA") = key.Item("TABLE_SCHEMA") Then
                                     ' The position is padded to two digits so the string sort
                                     ' follows column order, e.g. "03_Name (nvarchar(50) not
                                     ' null)".

@@ -16,6 +16,8 @@ Public Class ConnectTests
 
     <OneTimeSetUp>
     Public Sub MakeShop()
+        ' Listed before the shop, a database that master names but has no file can't be opened, as an offline one.
+        Sql("master", "insert into sysdatabases (name, dbid, crdate) select 'offline' || (max(dbid) + 1), max(dbid) + 1, max(crdate) from sysdatabases")
         Sql("master", "CREATE DATABASE " & Shop)
         Sql(Shop, "create table Customers (Name nvarchar(50) not null, Id int not null, Email nvarchar(100)); " &
             "create table Orders (OrderId int not null, Total real); create view BigOrders as select * from Orders where Total > 100; " &
