@@ -63,13 +63,11 @@ Public Class sql_connect
                     ' read (no tables where it can't be opened), and the listing goes on with the next one.
                     Try
                         bddconnect2.Open()
-
                         rstable = bddconnect2.GetSchema(System.Data.SqlClient.SqlClientMetaDataCollectionNames.Tables)
                         rscolumn = bddconnect2.GetSchema(System.Data.SqlClient.SqlClientMetaDataCollectionNames.Columns)
-                        bddconnect2.Close()
                     Catch ex As Exception
-                        bddconnect2.Close()
                     End Try
+                    bddconnect2.Close()
 
                     k = 0
                     For Each table As System.Data.DataRow In rstable.Rows
