@@ -90,7 +90,7 @@ Public Class Databases
             Dim backup As String = BackupFile(m.Groups(2).Value)
             Directory.CreateDirectory(Path.GetDirectoryName(backup))
             File.Delete(backup)
-            Using source = Open(Listed(m.Groups(1).Value)), copy As New SqliteConnection("Data Source=" & backup & ";Pooling=False")
+            Using source = Open(Listed(m.Groups(1).Value)), copy As New SqliteConnection(New SqliteConnectionStringBuilder With {.DataSource = backup, .Pooling = False}.ToString())
                 copy.Open()
                 source.BackupDatabase(copy)
             End Using
