@@ -93,7 +93,7 @@ Public Class Main
     ''' text fills the grid; anything else shows an affected-row count.
     ''' </summary>
     Private Sub Execute()
-        Dim flag As Boolean
+        Dim fillsGrid As Boolean
         ' Rebuilt on every run, so a database picked in ToolStripBase takes effect on the next
         ' execution.
         Dim constr As String = New SqlConnectionStringBuilder With {.DataSource = BaseUser.server, .InitialCatalog = _
@@ -110,15 +110,15 @@ Public Class Main
             ' select * from t" goes to the grid, while a batch that starts with any other word
             ' goes to the reader branch.
             If Mid(Trim(TextQuery.Text), 1, 6).ToUpper = "SELECT" Or Mid(Trim(TextQuery.Text), 1, 4).ToUpper = "DBCC" Then
-                flag = True
+                fillsGrid = True
             End If
         Else
             command.CommandText = TextQuery.SelectedText
             If Mid(Trim(TextQuery.SelectedText), 1, 6).ToUpper = "SELECT" Or Mid(Trim(TextQuery.SelectedText), 1, 4).ToUpper = "DBCC" Then
-                flag = True
+                fillsGrid = True
             End If
         End If
-        If flag = True Then
+        If fillsGrid = True Then
 
             Dim DA As New SqlDataAdapter
             Dim MyDataset As New DataSet
@@ -145,8 +145,8 @@ Public Class Main
                 con.Open()
                 dr = command.ExecuteReader()
                 MsgBox("ბრძანება შესრულდა წარმატებით" & vbCr & dr.RecordsAffected & " rows affected")
-            Catch b As Exception
-                MsgBox(b.Message)
+            Catch ex As Exception
+                MsgBox(ex.Message)
             Finally
                 ' Runs on success and on failure, so the connection is released either way.
                 con.Close()

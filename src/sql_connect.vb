@@ -123,7 +123,7 @@ Public Class sql_connect
 
         Catch ex As Exception
             ' Any failure lands here, leaving the tree holding whatever was added so far.
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
