@@ -3,7 +3,7 @@
 Public Class TdsSession
     Private Const Tabular As Byte = 4, DoneMore As Short = 1, DoneError As Short = 2, DoneCount As Short = &H10
     Private Const Done As Byte = &HFD, DoneProc As Byte = &HFE, DoneInProc As Byte = &HFF, SelectCommand As Short = &HC1
-    Private Shared ReadOnly Collation As Byte() = {9, 4, &HD0, 0, &H34}
+    Friend Shared ReadOnly Collation As Byte() = {9, 4, &HD0, 0, &H34}
 
     Private ReadOnly client As TcpClient
     Private ReadOnly stream As NetworkStream

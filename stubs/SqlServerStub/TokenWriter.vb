@@ -68,7 +68,8 @@ Public Class TokenWriter
                 Case Kind.Binary
                     Write(New Byte() {&HA5, &HFF, &HFF})
                 Case Kind.Text
-                    Write(New Byte() {&HE7, &HFF, &HFF, 9, 4, &HD0, 0, &H34})
+                    Write(New Byte() {&HE7, &HFF, &HFF})
+                    Write(TdsSession.Collation)
             End Select
             VarChar(result.Columns(i))
         Next
